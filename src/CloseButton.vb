@@ -18,6 +18,7 @@ Imports System.Drawing
     Public Sub New()
         ' Double buffering prevents flicker on each Invalidate.
         Me.DoubleBuffered = True
+        InitializeComponent()
     End Sub
 
     Private state_ As State = State.MouseAway
