@@ -42,7 +42,9 @@ Imports System.Drawing
                 Case State.MouseDown : .DrawImage(My.Resources.Down, 0, 0, Width, Height)
             End Select
             ' Centers the caption. For example, width 166 and text width 40 give x = 83 - 20 = 63.
-            .DrawString(Text, Font, New SolidBrush(ForeColor), CSng(((Width / 2) - CSng(GetStringSize(Text, Font).Width / 2))), CSng((Height / 2) - CSng(GetStringSize(Text, Font).Height / 2)))
+            Using B As New SolidBrush(ForeColor)
+                .DrawString(Text, Font, B, CSng(((Width / 2) - CSng(GetStringSize(Text, Font).Width / 2))), CSng((Height / 2) - CSng(GetStringSize(Text, Font).Height / 2)))
+            End Using
         End With
     End Sub
 
