@@ -43,7 +43,7 @@ Imports System.Drawing
             End Select
             ' Centers the caption. For example, width 166 and text width 40 give x = 83 - 20 = 63.
             Using B As New SolidBrush(ForeColor)
-                .DrawString(Text, Font, B, CSng(((Width / 2) - CSng(GetStringSize(Text, Font).Width / 2))), CSng((Height / 2) - CSng(GetStringSize(Text, Font).Height / 2)))
+                .DrawString(Text, Font, B, CSng(Width / 2 - GetStringSize(Text, Font).Width / 2), CSng(Height / 2 - GetStringSize(Text, Font).Height / 2))
             End Using
         End With
     End Sub
