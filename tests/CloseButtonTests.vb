@@ -18,7 +18,7 @@ Public Class CloseButtonTests
 
     ' The colour painted away from the edges, where the caption isn't drawn.
     Private Shared Function Shade(button As CloseButton) As Color
-        Return Color.FromArgb(Paint(button).GetPixel(20, 20).ToArgb())
+        Return Paint(button).GetPixel(20, 20)
     End Function
 
     <Fact>
